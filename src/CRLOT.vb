@@ -310,6 +310,7 @@ TrataErro:
 		oLot_L.TipoRestricao = mTipoRestricao
 		oLot_L.UsrID = mUsrID
 		oLot_L.UsrNivel = mUsrNivel
+		oLot_L.NroFilial = mNrofilial
 		oLot_L.TotalSet = True
 		oLot_L.MontaSet(mOrdem)
 		
