@@ -14,8 +14,16 @@ Public Class Banco
         Executa(Conexao, IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql")))
         Insere("EMPRESA_DESCRITOR", "1", "1")
         Insere("LOTACAO", "1", "10", "Financeiro", 1S, "", "C")
-        Insere("LOTACAO", "1", "11", "Contas a Pagar", 0S, "10", "A")
+        Insere("LOTACAO", "1", "11", "Contas a Pagar", 1S, "10", "A")
         Insere("LOTACAO", "1", "20", "Bens", 0S, "", "B")
+        ' Company 2 has a unit code that is not numeric.
+        Insere("EMPRESA_DESCRITOR", "2", "2")
+        Insere("LOTACAO", "2", "12", "Doze", 0S, "", "")
+        Insere("LOTACAO", "2", "A1", "Alfa", 0S, "", "")
+        ' User ANA's profile grants unit 11 on branch 1 and unit 20 on branch 2.
+        Insere("SIS_USUARIO_PERFIL", "ANA", "P1")
+        Insere("SIS_PERFIL_LOTACAO", "P1", "1", 1S, "11")
+        Insere("SIS_PERFIL_LOTACAO", "P1", "1", 2S, "20")
     End Sub
 
     Private Sub Insere(ByVal sTabela As String, ByVal ParamArray aValores() As Object)
