@@ -154,17 +154,11 @@ Namespace VBLibrary
     Public Class VB6ComboBox
         Inherits ComboBox
 
-        Private mStyle As VBRUN.ComboBoxConstants
-
         ' VB6's Click: raised when the selection changes, by a user's pick or a ListIndex set.
         Public Shadows Event Click As EventHandler
 
-        Public Property Style() As VBRUN.ComboBoxConstants
-            Get
-                Return mStyle
-            End Get
+        Public WriteOnly Property Style() As VBRUN.ComboBoxConstants
             Set(ByVal Value As VBRUN.ComboBoxConstants)
-                mStyle = Value
                 DropDownStyle = If(Value = VBRUN.ComboBoxConstants.vbComboDropdownList, ComboBoxStyle.DropDownList, ComboBoxStyle.DropDown)
             End Set
         End Property
@@ -175,20 +169,14 @@ Namespace VBLibrary
             End Get
         End Property
 
-        Public Property ListIndex() As Integer
-            Get
-                Return SelectedIndex
-            End Get
+        Public WriteOnly Property ListIndex() As Integer
             Set(ByVal Value As Integer)
                 SelectedIndex = Value
             End Set
         End Property
 
         ' The width in twips, 15 to a pixel, as VB6 code sets it at run time.
-        Public Shadows Property Width() As Single
-            Get
-                Return MyBase.Width * 15
-            End Get
+        Public Shadows WriteOnly Property Width() As Single
             Set(ByVal Value As Single)
                 MyBase.Width = CInt(Value / 15)
             End Set
