@@ -249,8 +249,10 @@ Partial Public Class CRLOT
 		oLot.CodEmpresa = mCodEmpresa
 		' When the company fails this check, structured codes and the format are switched off
 		' whatever the caller set. A later CR_CodigoEstruturado set before CR_Carrega would turn
-		' them back on.
+		' them back on. Its rows are read with DoEvents too, so a click meanwhile is left aside.
+		mLoading = True
 		oLot.VerificaCompatibilidade()
+		mLoading = False
 		If oLot.Retorno = 1 Then
 			' Caso positivo, desabilita codigo estruturado
 			mCodigoEstruturado = False
@@ -331,8 +333,8 @@ TrataErro:
 			cbLotacao.Items.Add(New MeuItemData("0", "<Selecione uma Lotação>"))
 		End If
 		
-		' Rows are read until Retorno leaves 0. DoEvents lets pending window messages, clicks
-		' included, run between rows while the list is only partly filled.
+		' Rows are read until Retorno leaves 0. DoEvents lets pending window messages run between
+		' rows; a click among them is left aside by cbLotacao_Click while mLoading is set.
 		Do While oLot_L.Retorno = 0
 			sCodLot = fFormataCodigo(oLot_L.CodLotacao)
 			cbLotacao.Items.Add(New MeuItemData(sCodLot, sCodLot & "-" & oLot_L.Denominacao))
@@ -340,6 +342,7 @@ TrataErro:
 			oLot_L.LeProximo()
 			VBLibrary.VB6Methods.DoEvents6()
 		Loop 
+		mLoading = False
 		
 		If cbLotacao.ListCount > 0 Then
 			cbLotacao.ListIndex = 0
@@ -373,6 +376,9 @@ TrataErro:
 			ErroEventDispatcher.Raise(Me, "Erro", 1005, "", "Seleção", 1)
 			Exit Sub
 		End If
+		
+		' While oLot's rows are read (mLoading), a lookup would reset its cursor and cut them short.
+		If mLoading Then Exit Sub
 		
 		mClicado = True
 		

@@ -72,6 +72,14 @@ Public Class CRLOTTests
         oCRLOT.CR_Inicializa()
 
         Assert.Equal({"12-Doze", "A1-Alfa"}, Linhas(oCRLOT))
+
+        ' Company 1's codes are numeric; a pick of "A1" while they are checked leaves the codes structured.
+        oCRLOT.CR_CodEmpresa = "1"
+        oCRLOT.CR_CodigoEstruturado = True
+        oCRLOT.CreateControl()
+        Combo(oCRLOT).BeginInvoke(Sub() Combo(oCRLOT).SelectedIndex = 1)
+        oCRLOT.CR_Inicializa()
+        Assert.Equal({"1000-Financeiro", "1100-Contas a Pagar", "2000-Bens"}, Linhas(oCRLOT))
     End Sub
 
     <Fact>
@@ -83,6 +91,9 @@ Public Class CRLOTTests
         oCRLOT.CR_IncluiMsgSelecao = True
         oCRLOT.CR_CodigoEstruturado = True
         oCRLOT.CR_NroPosicoesCodigo = 3
+        ' A user's pick that arrives while the rows are read leaves the list whole.
+        oCRLOT.CreateControl()
+        Combo(oCRLOT).BeginInvoke(Sub() Combo(oCRLOT).SelectedIndex = 1)
         oCRLOT.CR_Carrega()
 
         Assert.Equal({"<Selecione uma Lotação>", "110-Contas a Pagar", "100-Financeiro"}, Linhas(oCRLOT))
