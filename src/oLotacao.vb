@@ -122,6 +122,7 @@ Friend Class oLotacao
     Public Sub MontaSet(ByVal pOrdem As Short)
         On Error GoTo VBFixesErrorLabel
         Dim lSql As String = ""
+        If Not mDset Is Nothing AndAlso mDset.State = ADODB.ObjectStateEnum.adStateOpen Then mDset.Close()
         mDset = Nothing
         If Not mTotalSet Then
             lSql = "SELECT * FROM LOTACAO, EMPRESA_DESCRITOR"
@@ -210,7 +211,7 @@ VBFixesErrorLabel:
 
     '+---------------------------------------------------------------------------------------------'
     Public Sub LeProximo()
-        On Error Resume Next
+        On Error GoTo VBFixesErrorLabel
         'Le o proximo registro do recordset (pode ser da tabela inteira)
         If mDset Is Nothing Then
             mRetorno = 1
@@ -222,6 +223,13 @@ VBFixesErrorLabel:
             Exit Sub
         End If
         sMoveDados()
+        Exit Sub
+VBFixesErrorLabel:
+        mMsgErro = Err.Description
+        mCodErro = Err.Number
+        mOndeOcorreu = "Método: LeProximo"
+        mTipoErro = 0
+        mRetorno = 2
     End Sub
     '+---------------------------------------------------------------------------------------------'
     Public Sub VerificaCompatibilidade()
@@ -254,6 +262,7 @@ VBFixesErrorLabel:
                 DoEvents6()
             End If
         Loop
+        lSet.Close()
 VBFixesExitLabel:
         lSet = Nothing
         Exit Sub

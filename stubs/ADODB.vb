@@ -8,6 +8,11 @@ Namespace ADODB
         adOpenForwardOnly = 0
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
     Public Class Connection
         Private mConn As NpgsqlConnection
 
@@ -32,6 +37,7 @@ Namespace ADODB
         Private ReadOnly mNomes As New List(Of String)
         Private ReadOnly mLinhas As New List(Of Object())
         Private mPos As Integer
+        Private mState As ObjectStateEnum = ObjectStateEnum.adStateOpen
 
         Friend Sub New(ByVal oReader As NpgsqlDataReader)
             For i As Integer = 0 To oReader.FieldCount - 1
@@ -52,6 +58,17 @@ Namespace ADODB
 
         Public Sub MoveNext()
             mPos += 1
+        End Sub
+
+        Public ReadOnly Property State() As ObjectStateEnum
+            Get
+                Return mState
+            End Get
+        End Property
+
+        Public Sub Close()
+            mLinhas.Clear()
+            mState = ObjectStateEnum.adStateClosed
         End Sub
 
         ' Field names are matched without regard to case, as ADO does; NULL reads as DBNull.
