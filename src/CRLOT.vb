@@ -249,7 +249,7 @@ Partial Public Class CRLOT
 		oLot.CodEmpresa = mCodEmpresa
 		' When the company fails this check, structured codes and the format are switched off
 		' whatever the caller set. A later CR_CodigoEstruturado set before CR_Carrega would turn
-		' them back on. Its rows are read with DoEvents too, so a click meanwhile is left aside.
+		' them back on. The check reads its rows with DoEvents too, so a click meanwhile is left aside.
 		mLoading = True
 		oLot.VerificaCompatibilidade()
 		mLoading = False
