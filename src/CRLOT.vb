@@ -412,7 +412,7 @@ TrataErro:
 		oLot_L.TotalSet = False
 		' With TotalSet False and CodLotacao set, MontaSet looks up the single selected unit
 		' rather than the whole list.
-		oLot_L.MontaSet(0)
+		oLot_L.MontaSet(crEnumLOTOrdemSet.cr0OrdemCodigo)
 		
 		' Retorno 0 stores every field of the chosen unit, and 2 clears them all and raises Erro.
 		' Any other value keeps the previous selection and raises neither event.

@@ -150,14 +150,14 @@ Friend Class oLotacao
                 lSql = lSql & " WHERE UP.CodUsuario=$[" & mUsrID & "])"
 
             End If
-            If mSelecaoTipoLotacao = 1 Then
+            If mSelecaoTipoLotacao = crEnumLOTTipoSelecao.cr1TipoAnalitico Then
                 lSql = lSql & " AND L.lotTipoLotacao=%0"
-            ElseIf mSelecaoTipoLotacao = 2 Then
+            ElseIf mSelecaoTipoLotacao = crEnumLOTTipoSelecao.cr2TipoSintetico Then
                 lSql = lSql & " AND L.lotTipoLotacao=%1"
             End If
-            If pOrdem = 0 Then
+            If pOrdem = crEnumLOTOrdemSet.cr0OrdemCodigo Then
                 lSql = lSql & " ORDER BY L.lotCodLotacao"
-            ElseIf pOrdem = 1 Then
+            ElseIf pOrdem = crEnumLOTOrdemSet.cr1OrdemNome Then
                 lSql = lSql & " ORDER BY L.lotDenominacao"
             Else
                 lSql = lSql & " ORDER BY L.lotChaveAcesso"
