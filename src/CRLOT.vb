@@ -444,37 +444,35 @@ TrataErro:
 	Private Function fFormataCodigo(ByVal pCodigo As String) As String
 		' DESCRICAO: 	Formata o codigo de lotacao
 		
-		Dim k1 As Short
-		Dim k2 As Short
-		Dim k3 As String
+		Dim iTamanho As Short
+		Dim sFormatado As String
 		
 		On Error GoTo TrataErro
 		
-		k3 = pCodigo
+		sFormatado = pCodigo
 		
 		If mCodigoEstruturado Then
 			If pCodigo <> "" Then
-				k2 = mNroPosicoes
-				k1 = VBLibrary.VB6Methods.Len6(pCodigo)
+				iTamanho = VBLibrary.VB6Methods.Len6(pCodigo)
 				
-				If k1 < k2 Then
+				If iTamanho < mNroPosicoes Then
 					' Right-pads with zeros up to mNroPosicoes and never truncates. With
 					' mNroPosicoes = 6, "12" becomes "120000"; "1234567" is left as is.
-					k3 = pCodigo & VBLibrary.VB6Methods.String6(k2 - k1, "0")
+					sFormatado = pCodigo & VBLibrary.VB6Methods.String6(mNroPosicoes - iTamanho, "0")
 				Else
-					k3 = pCodigo
+					sFormatado = pCodigo
 				End If
 			End If
 		End If
 		
 MontaSaida:
-		fFormataCodigo = k3
+		fFormataCodigo = sFormatado
 		
 		Exit Function
 		'Tratamento de erro
 TrataErro: 
-		' On any error the code is returned unchanged, because k3 was set to pCodigo before the
-		' first step that can fail.
+		' On any error the code is returned unchanged, because sFormatado was set to pCodigo
+		' before the first step that can fail.
 		Resume MontaSaida
 	End Function
 	
