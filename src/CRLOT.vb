@@ -108,7 +108,6 @@ Partial Public Class CRLOT
 	System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
 	Public Property CR_DBConexao() As Connection
 		Set(ByVal oADOConx As Connection)
-			goDBConexao = New ADODB.Connection
 			goDBConexao = oADOConx
 		End Set
 		Get
