@@ -277,7 +277,6 @@ TrataErro:
 		'				Retornado em combo
 		'				Retorna True ou False
 		
-		Dim oLot_L As oLotacao
 		Dim sCodLot As String
 		
 		On Error GoTo TrataErro
@@ -305,20 +304,19 @@ TrataErro:
 		End If
 
 		' Uses the oLot set up in CR_Inicializa, so CR_Carrega depends on that call having run.
-		oLot_L = oLot
-		oLot_L.CodEmpresa = mCodEmpresa
-		oLot_L.SelecaoTipoLotacao = mSelecaoTipo
-		oLot_L.TipoRestricao = mTipoRestricao
-		oLot_L.UsrID = mUsrID
-		oLot_L.UsrNivel = mUsrNivel
-		oLot_L.NroFilial = mNrofilial
-		oLot_L.TotalSet = True
-		oLot_L.MontaSet(mOrdem)
+		oLot.CodEmpresa = mCodEmpresa
+		oLot.SelecaoTipoLotacao = mSelecaoTipo
+		oLot.TipoRestricao = mTipoRestricao
+		oLot.UsrID = mUsrID
+		oLot.UsrNivel = mUsrNivel
+		oLot.NroFilial = mNrofilial
+		oLot.TotalSet = True
+		oLot.MontaSet(mOrdem)
 		
-		If oLot_L.Retorno = 2 Then
-			ErroEventDispatcher.Raise(Me, "Erro", oLot_L.CodErro, oLot_L.MsgErro, oLot_L.OndeOcorreu, oLot_L.TipoErro)
+		If oLot.Retorno = 2 Then
+			ErroEventDispatcher.Raise(Me, "Erro", oLot.CodErro, oLot.MsgErro, oLot.OndeOcorreu, oLot.TipoErro)
 			GoTo MontaSaida
-		ElseIf oLot_L.Retorno = 1 Then
+		ElseIf oLot.Retorno = 1 Then
 			' Retorno 1 from the list query is reported as error 723, with the branch number as
 			' the description, and the combo is left empty.
 			ErroEventDispatcher.Raise(Me, "Erro", 723, CStr(mNrofilial), "Método: BuscaLotações", 1)
@@ -334,11 +332,11 @@ TrataErro:
 		
 		' Rows are read until Retorno leaves 0. DoEvents lets pending window messages run between
 		' rows; a click among them is left aside by cbLotacao_Click while mLoading is set.
-		Do While oLot_L.Retorno = 0
-			sCodLot = fFormataCodigo(oLot_L.CodLotacao)
-			cbLotacao.Items.Add(New MeuItemData(sCodLot, sCodLot & "-" & oLot_L.Denominacao))
+		Do While oLot.Retorno = 0
+			sCodLot = fFormataCodigo(oLot.CodLotacao)
+			cbLotacao.Items.Add(New MeuItemData(sCodLot, sCodLot & "-" & oLot.Denominacao))
 			
-			oLot_L.LeProximo()
+			oLot.LeProximo()
 			VBLibrary.VB6Methods.DoEvents6()
 		Loop 
 		mLoading = False
@@ -347,7 +345,6 @@ TrataErro:
 			cbLotacao.ListIndex = 0
 		End If
 		
-		oLot_L = Nothing
 		fBuscaLotacoes = True
 		
 MontaSaida: 
@@ -365,7 +362,6 @@ TrataErro:
 	End Function
 	
 	Private Sub cbLotacao_Click() Handles cbLotacao.Click
-		Dim oLot_L As oLotacao
 		Dim sCodLotacao As String = ""
 		
 		On Error GoTo TrataErro
@@ -405,33 +401,31 @@ TrataErro:
 			sCodLotacao = cbLotacao.SelectedItem.Valor
 		End If
 		
-		oLot_L = oLot
-		oLot_L.CodEmpresa = mCodEmpresa
-		oLot_L.CodLotacao = sCodLotacao
-		oLot_L.TotalSet = False
+		oLot.CodEmpresa = mCodEmpresa
+		oLot.CodLotacao = sCodLotacao
+		oLot.TotalSet = False
 		' With TotalSet False and CodLotacao set, MontaSet looks up the single selected unit
 		' rather than the whole list.
-		oLot_L.MontaSet(crEnumLOTOrdemSet.cr0OrdemCodigo)
+		oLot.MontaSet(crEnumLOTOrdemSet.cr0OrdemCodigo)
 		
 		' Retorno 0 stores every field of the chosen unit, and 2 clears them all and raises Erro.
 		' Any other value keeps the previous selection and raises neither event.
-		If oLot_L.Retorno = 0 Then
+		If oLot.Retorno = 0 Then
 			mCodLotacao = sCodLotacao
-			mNomeLotacao = oLot_L.Denominacao
-			mTipoLotacao = oLot_L.TipoLotacao
-			mNodoPai = oLot_L.NodoPai
-			mChaveAcesso = oLot_L.ChaveAcesso
+			mNomeLotacao = oLot.Denominacao
+			mTipoLotacao = oLot.TipoLotacao
+			mNodoPai = oLot.NodoPai
+			mChaveAcesso = oLot.ChaveAcesso
 			VBLibrary.Events.VB6BooleanEventDispatcher.Raise(Me, "Resposta", True)
-		ElseIf oLot_L.Retorno = 2 Then
+		ElseIf oLot.Retorno = 2 Then
 			mCodLotacao = ""
 			mNomeLotacao = ""
 			mTipoLotacao = 0
 			mNodoPai = ""
 			mChaveAcesso = ""
-			ErroEventDispatcher.Raise(Me, "Erro", oLot_L.CodErro, oLot_L.MsgErro, oLot_L.OndeOcorreu, oLot_L.TipoErro)
+			ErroEventDispatcher.Raise(Me, "Erro", oLot.CodErro, oLot.MsgErro, oLot.OndeOcorreu, oLot.TipoErro)
 		End If
 		
-		oLot_L = Nothing
 		Exit Sub
 		'Tratamento de erro
 TrataErro: 
